@@ -118,8 +118,8 @@ Public Class Form1
         Me.txtImageDirectory_Leave(sender, e)
 
         strExecutablePath = Application.ExecutablePath
-        strExecutablePath = Strings.Left(strExecutablePath, strExecutablePath.LastIndexOf("\"))
-        strImagePath = strExecutablePath.TrimEnd("\") & "\" & "Wallpaper.bmp"
+        strExecutablePath = Strings.Left(strExecutablePath, strExecutablePath.LastIndexOf(Path.DirectorySeparatorChar))
+        strImagePath = strExecutablePath.TrimEnd(Path.DirectorySeparatorChar) & Path.DirectorySeparatorChar & "Wallpaper.bmp"
 
         'Set up hotkeys
         ddlHotkeyRandom.SelectedItem = ConfigSetting("HotkeyModifiersRandom")
@@ -391,8 +391,8 @@ Public Class Form1
             Else
                 'Maybe the user entered just the subdirectory of the application
                 Dim strExecutablePath As String = Application.ExecutablePath
-                strExecutablePath = Strings.Left(strExecutablePath, strExecutablePath.LastIndexOf("\"))
-                If Directory.Exists(strExecutablePath.TrimEnd("\") & "\" & Me.txtImageDirectory.Text) Then
+                strExecutablePath = Strings.Left(strExecutablePath, strExecutablePath.LastIndexOf(Path.DirectorySeparatorChar))
+                If Directory.Exists(strExecutablePath.TrimEnd(Path.DirectorySeparatorChar) & Path.DirectorySeparatorChar & Me.txtImageDirectory.Text) Then
                     boolImageDirectoryValid = True
                     LoadImages()
                 Else
@@ -713,16 +713,16 @@ Public Class Form1
 
     Private Shared Sub LoadConfig()
         Dim strExecutablePath As String = Application.ExecutablePath
-        strExecutablePath = Strings.Left(strExecutablePath, strExecutablePath.LastIndexOf("\"))
+        strExecutablePath = Strings.Left(strExecutablePath, strExecutablePath.LastIndexOf(Path.DirectorySeparatorChar))
         conf_objXML = New Xml.XmlDocument
-        conf_objXML.Load(strExecutablePath.TrimEnd("\") & "\" & "LantaZa.config")
+        conf_objXML.Load(strExecutablePath.TrimEnd(Path.DirectorySeparatorChar) & Path.DirectorySeparatorChar & "LantaZa.config")
 
     End Sub
 
     Private Shared Sub SaveConfig()
         Dim strExecutablePath As String = Application.ExecutablePath
-        strExecutablePath = Strings.Left(strExecutablePath, strExecutablePath.LastIndexOf("\"))
-        conf_objXML.Save(strExecutablePath.TrimEnd("\") & "\" & "LantaZa.config")
+        strExecutablePath = Strings.Left(strExecutablePath, strExecutablePath.LastIndexOf(Path.DirectorySeparatorChar))
+        conf_objXML.Save(strExecutablePath.TrimEnd(Path.DirectorySeparatorChar) & Path.DirectorySeparatorChar & "LantaZa.config")
     End Sub
 
     Friend Shared Property ConfigSetting(ByVal strKey As String) As String
