@@ -510,7 +510,7 @@ Public Class Form1
                 Me.fs.Close()
                 Me.fs = Nothing
             End Try
-            sbStatusBar.Operation = "Set to image " & _intCurrentImage & " - " & _aryImages(_intCurrentImage)
+            sbStatusBar.Operation = "Set to image " & _intCurrentImage & " - " & strImageFile
 
         Catch ex As Exception
             MsgBox("There was an error setting the wallpaper: " & ex.Message)
@@ -576,6 +576,33 @@ Public Class Form1
         Catch ex As Exception
             MsgBox(ex.ToString)
         End Try
+    End Sub
+
+    Private Sub resampleImage(ByVal strFileName As String, ByVal intWidth As Integer, ByVal intHeight As Integer, ByVal boolWatermark As Boolean, ByVal boolShowImageName As Boolean)
+        Me.objResizedImage = New Bitmap(intWidth, intHeight)
+        Dim gfx As System.Drawing.Graphics = System.Drawing.Graphics.FromImage(Me.objResizedImage)
+        gfx.InterpolationMode = InterpolationMode.HighQualityBicubic
+        gfx.CompositingQuality = System.Drawing.Drawing2D.CompositingQuality.HighQuality
+        gfx.SmoothingMode = SmoothingMode.HighQuality
+        gfx.DrawImage(Me.objImage, New Rectangle(0, 0, intWidth, intHeight))
+
+        Dim solidBrushBackground As New SolidBrush(Color.FromArgb(128, 0, 0, 0))
+        If boolShowImageName Then
+            'Write the background then the foreground
+            Dim fntName As New Font(FontFamily.GenericSansSerif, 10, FontStyle.Bold)
+            Dim strName As String = Path.GetFileName(strFileName)
+            gfx.DrawString(strName, fntName, solidBrushBackground, MARGIN_LEFT + 2, intHeight - MARGIN_BOTTOM - fntName.Height + 2)
+            gfx.DrawString(strName, fntName, Brushes.White, MARGIN_LEFT, intHeight - MARGIN_BOTTOM - fntName.Height)
+        End If
+        If boolWatermark Then
+            'Unlicensed copies carry a watermark across the middle of the image
+            Dim fntWatermark As New Font(FontFamily.GenericSansSerif, Math.Max(8, intWidth \ 40), FontStyle.Bold)
+            Dim fmtFormat As New StringFormat() : fmtFormat.Alignment = StringAlignment.Center : fmtFormat.LineAlignment = StringAlignment.Center
+            Dim strWatermark As String = "Unlicensed copy of LantaZa" & vbCrLf & "Purchase a license at " & Me.strURL
+            gfx.DrawString(strWatermark, fntWatermark, solidBrushBackground, New RectangleF(2, 2, intWidth, intHeight), fmtFormat)
+            gfx.DrawString(strWatermark, fntWatermark, New SolidBrush(Color.FromArgb(192, 255, 255, 255)), New RectangleF(0, 0, intWidth, intHeight), fmtFormat)
+        End If
+        gfx.Dispose()
     End Sub
 
     Private Function GetCalendarWidth(ByVal intFontSize As Integer) As Integer
