@@ -21,6 +21,8 @@ Friend Module Desktop
     Friend Nags As Integer
     ''' <summary>The XOR key of the licence key format, for building keys that the check refuses.</summary>
     Friend Const LicenceCipher As String = "7y67bpl[&^&TOYuyd8o7((*^TRY$Cty4plc56VTY&%$CYpo;.sx"
+    ''' <summary>A key that keeps every rule of the format but its date, which is past: the check refuses it as expired.</summary>
+    Friend ReadOnly ExpiredKey As String = Form1.Encrypt("1234|bss|1522756|" & New Date(2020, 1, 1).Ticks & "|1879080904", LicenceCipher)
     Friend DialogAnswer As Action(Of Form)
     Private Const Hidden As BindingFlags = BindingFlags.Instance Or BindingFlags.NonPublic Or BindingFlags.Static
     Private ReadOnly _stderrFile As String = Path.Combine(Folder, "user32.log")
@@ -173,6 +175,22 @@ Friend Module Desktop
         Return form
     End Function
 
+    ''' <summary>Starts LantaZa, runs the user's steps and closes it again.</summary>
+    Friend Sub WithLantaZa(ByVal settings As String(), ByVal steps As Action(Of Form1))
+        OnDesktop(Sub()
+            Dim form As Form1 = StartLantaZa(settings)
+            Try
+                steps(form)
+            Finally
+                If Not form.IsDisposed Then form.Close()
+            End Try
+        End Sub)
+    End Sub
+
+    Friend Function WallpaperSetTo(ByVal form As Form1, ByVal file As String) As Boolean
+        Return form.sbStatusBar.Operation.StartsWith("Set to image ") AndAlso form.sbStatusBar.Operation.EndsWith(" - " & file)
+    End Function
+
     ''' <summary>The version the update feed of stubs/ lists for LantaZa; starts the feed if it is not running.</summary>
     Friend Sub FeedVersion(ByVal version As String)
         File.WriteAllText(_feedData, "LantaZa " & version & vbLf)
@@ -236,12 +254,13 @@ Friend Module Desktop
         Return Math.Abs(CInt(a.R) - b.R) < 12 AndAlso Math.Abs(CInt(a.G) - b.G) < 12 AndAlso Math.Abs(CInt(a.B) - b.B) < 12
     End Function
 
-    ''' <summary>The smallest rectangle holding every pixel of the wallpaper in that colour (empty when there is none).</summary>
-    Friend Function Bounds(ByVal picture As Bitmap, ByVal colour As Color) As Rectangle
+    ''' <summary>The smallest rectangle holding every pixel of the wallpaper in that colour, or near it (empty when there is none).</summary>
+    Friend Function Bounds(ByVal picture As Bitmap, ByVal colour As Color, Optional ByVal nearly As Boolean = False) As Rectangle
         Dim left As Integer = picture.Width, top As Integer = picture.Height, right As Integer = -1, bottom As Integer = -1
-        For y As Integer = 0 To picture.Height - 1 Step 2
+        For y As Integer = 0 To picture.Height - 1
             For x As Integer = 0 To picture.Width - 1
-                If picture.GetPixel(x, y).ToArgb = colour.ToArgb Then
+                Dim pixel As Color = picture.GetPixel(x, y)
+                If pixel.ToArgb = colour.ToArgb OrElse (nearly AndAlso Near(pixel, colour)) Then
                     left = Math.Min(left, x) : right = Math.Max(right, x) : top = Math.Min(top, y) : bottom = Math.Max(bottom, y)
                 End If
             Next
