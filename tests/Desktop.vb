@@ -98,7 +98,7 @@ Friend Module Desktop
     Friend Function ChooseFile(ByVal file As String) As Action(Of Form)
         Return Sub(dialog)
                    'Mono's file view makes thumbnails on a thread of its own; closing before it ends deadlocks
-                   Wait(1500)
+                   Wait(3000)
                    dialog.Controls.OfType(Of ComboBox).First(Function(c) c.DropDownStyle = ComboBoxStyle.DropDown).Text = file
                    ClickButton(dialog, "Open")
                End Sub
