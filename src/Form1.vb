@@ -418,7 +418,7 @@ Public Class Form1
 
     Private Sub LoadImages()
         ReDim _aryImages(-1)
-        LoadImages(Me.txtImageDirectory.Text)
+        LoadImages(IIf(Directory.Exists(Me.txtImageDirectory.Text), Me.txtImageDirectory.Text, Path.Combine(Path.GetDirectoryName(Application.ExecutablePath), Me.txtImageDirectory.Text)))
         sbStatusBar.Operation = "Done - loaded " & _aryImages.Length & " image" & IIf(_aryImages.Length = 1, "", "s")
         sbStatusBar.Refresh()
     End Sub

@@ -32,6 +32,15 @@ Public Class JobTests
             TypeInto(form.txtImageDirectory, folder)
             Assert.Equal("Done - loaded 2 images", form.sbStatusBar.Operation)
 
+            Dim beside As String = Path.Combine(Desktop.Folder, Path.GetFileName(other))
+            Directory.CreateDirectory(beside)
+            File.Copy(Path.Combine(other, "d.jpg"), Path.Combine(beside, "d.jpg"))
+            File.Copy(Path.Combine(other, "d.jpg"), Path.Combine(beside, "e.jpg"))
+            Environment.CurrentDirectory = RepoRoot
+            TypeInto(form.txtImageDirectory, Path.GetFileName(beside))
+            Environment.CurrentDirectory = Desktop.Folder
+            Assert.Equal("Done - loaded 2 images", form.sbStatusBar.Operation)
+
             TypeInto(form.txtImageDirectory, Path.Combine(folder, "missing"))
             Assert.Equal({"Image directory does not exist"}, Messages)
 

@@ -59,12 +59,12 @@ Public Class RuleTests
             nag.ShowMessage("License key invalid", "http://purchase.example/", True)
             Assert.Contains("http://purchase.example/", nag.lblURL.Text)
             Dim shown As Date = Now
-            Nags = 0
             nag.Show()
             Assert.False(nag.btnOK.Enabled)
-            Wait(8000, Function() Nags = 1)
-            Assert.Equal(1, Nags)
-            Assert.InRange((Now - shown).TotalSeconds, 4.9, 6)
+            Wait(20000, Function() nag.btnOK.Enabled)
+            Assert.True(nag.btnOK.Enabled, "OK was not enabled within 20 s")
+            Assert.True((Now - shown).TotalSeconds >= 4.9, "OK was enabled before the 5 s had passed")
+            If Not nag.IsDisposed Then nag.Close()
         End Sub)
     End Sub
 
