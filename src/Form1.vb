@@ -155,7 +155,9 @@ Public Class Form1
             oHotkeyModifiersFunction = oHotkeyModifiersFunction + HotkeyModifierFlags.MOD_SHIFT
         End If
 
-        RegisterHotkey(Handle, intID, oHotkeyModifiersFunction, CInt(System.Enum.Parse(GetType(Keys), txtHotkey.Text)))
+        'A text that names no key (yet) registers nothing
+        Dim oKey As Keys
+        If System.Enum.TryParse(txtHotkey.Text, oKey) Then RegisterHotkey(Handle, intID, oHotkeyModifiersFunction, CInt(oKey))
     End Sub
 
     Private Sub UnregisterHotkey(ByVal intID As Integer)
@@ -642,7 +644,7 @@ Public Class Form1
             Next
         End If
         If lngNextWidth > 0 Then
-            For lngCurrent = 1 To Int32.Parse(ddlFutureMonths.SelectedItem.Substring(0, ddlPreviousMonths.SelectedItem.IndexOf(" ")))
+            For lngCurrent = 1 To Int32.Parse(ddlFutureMonths.SelectedItem.Substring(0, ddlFutureMonths.SelectedItem.IndexOf(" ")))
                 lngNextHeight += GetCalendarHeight(lngCurrent, ddlFontSizeOtherMonths.SelectedItem)
             Next
         End If
@@ -680,7 +682,7 @@ Public Class Form1
         lngX += lngCurrentMonthWidth
         If lngNextWidth > 0 Then
             Dim lngY1 As Integer = lngY
-            For lngCurrent = 1 To Int32.Parse(ddlFutureMonths.SelectedItem.Substring(0, ddlPreviousMonths.SelectedItem.IndexOf(" ")))
+            For lngCurrent = 1 To Int32.Parse(ddlFutureMonths.SelectedItem.Substring(0, ddlFutureMonths.SelectedItem.IndexOf(" ")))
                 lngY1 += DrawCalendar(gfx, lngCurrent, ddlFontSizeOtherMonths.SelectedItem, lngX, lngY1)
             Next
         End If

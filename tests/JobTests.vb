@@ -133,6 +133,7 @@ Public Class JobTests
     Public Sub HotkeysAreRegisteredAgainOnChangeAndTheirMessageSwitchesTheWallpaper()
         Dim folder As String = MakeImages("a.jpg", 40, 30, Color.Red)
         WithLantaZa({"ImageDirectory", folder}, Sub(form)
+            form.txtHotkeyRandom.Text = "-"
             Dim before As Integer = User32Lines().Length
             form.ddlHotkeyNext.SelectedItem = "Ctl + Alt + Shift"
             form.txtHotkeyRandom.Text = "Q"

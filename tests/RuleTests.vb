@@ -212,6 +212,10 @@ Public Class RuleTests
             form.ddlFutureMonths.SelectedItem = "2 months"
             Dim months As Rectangle = draw()
             Assert.True(months.Width > larger.Width + 2 * 7 * 21, months.ToString & " after " & larger.ToString)
+            form.ddlFutureMonths.Items.Add("12 months")
+            form.ddlFutureMonths.SelectedItem = "12 months"
+            Dim year As Rectangle = draw()
+            Assert.True(year.Height > months.Height, year.ToString & " after " & months.ToString)
         End Sub)
     End Sub
 End Class
