@@ -503,13 +503,13 @@ Public Class Form1
                 SystemParametersInfo(SPI_SETDESKWALLPAPER, 0, Me.strImagePath, SPIF_UPDATEINIFILE Or SPIF_SENDWININICHANGE)
             Finally
                 'Tidy up resources
-                Me.objImage.Dispose()
-                Me.objProcessedImage.Dispose()
-                Me.objResizedImage.Dispose()
+                If Not Me.objImage Is Nothing Then Me.objImage.Dispose()
+                If Not Me.objProcessedImage Is Nothing Then Me.objProcessedImage.Dispose()
+                If Not Me.objResizedImage Is Nothing Then Me.objResizedImage.Dispose()
                 Me.objImage = Nothing
                 Me.objProcessedImage = Nothing
                 Me.objResizedImage = Nothing
-                Me.fs.Close()
+                If Not Me.fs Is Nothing Then Me.fs.Close()
                 Me.fs = Nothing
             End Try
             sbStatusBar.Operation = "Set to image " & _intCurrentImage & " - " & strImageFile
@@ -564,6 +564,7 @@ Public Class Form1
             Dim rect As New Rectangle(CInt((intMaxWidth - intWidth) / 2), CInt((intMaxHeight - intHeight) / 2), intWidth, intHeight)
             gfx.DrawImage(Me.objResizedImage, rect, New Rectangle(0, 0, intWidth, intHeight), GraphicsUnit.Pixel)
             Me.objResizedImage.Dispose()
+            gfx.Dispose()
 
             'Draw the calendar over the resized image
             If Me.chkShowCalendar.Checked Then
@@ -573,10 +574,13 @@ Public Class Form1
                 Else
                     rectCalendar = rect
                 End If
-                Me.DrawCalendar(Graphics.FromImage(Me.objProcessedImage), rectCalendar)
+                Dim gfxCalendar As System.Drawing.Graphics = Graphics.FromImage(Me.objProcessedImage)
+                Me.DrawCalendar(gfxCalendar, rectCalendar)
+                gfxCalendar.Dispose()
             End If
         Catch ex As Exception
             MsgBox(ex.ToString)
+            Throw
         End Try
     End Sub
 
@@ -595,15 +599,19 @@ Public Class Form1
             Dim strName As String = Path.GetFileName(strFileName)
             gfx.DrawString(strName, fntName, solidBrushBackground, MARGIN_LEFT + 2, intHeight - MARGIN_BOTTOM - fntName.Height + 2)
             gfx.DrawString(strName, fntName, Brushes.White, MARGIN_LEFT, intHeight - MARGIN_BOTTOM - fntName.Height)
+            fntName.Dispose()
         End If
         If boolWatermark Then
             'Unlicensed copies carry a watermark across the middle of the image
             Dim fntWatermark As New Font(FontFamily.GenericSansSerif, Math.Max(8, intWidth \ 40), FontStyle.Bold)
             Dim fmtFormat As New StringFormat() : fmtFormat.Alignment = StringAlignment.Center : fmtFormat.LineAlignment = StringAlignment.Center
             Dim strWatermark As String = "Unlicensed copy of LantaZa" & vbCrLf & "Purchase a license at " & Me.strURL
+            Dim solidBrushWatermark As New SolidBrush(Color.FromArgb(192, 255, 255, 255))
             gfx.DrawString(strWatermark, fntWatermark, solidBrushBackground, New RectangleF(2, 2, intWidth, intHeight), fmtFormat)
-            gfx.DrawString(strWatermark, fntWatermark, New SolidBrush(Color.FromArgb(192, 255, 255, 255)), New RectangleF(0, 0, intWidth, intHeight), fmtFormat)
+            gfx.DrawString(strWatermark, fntWatermark, solidBrushWatermark, New RectangleF(0, 0, intWidth, intHeight), fmtFormat)
+            solidBrushWatermark.Dispose() : fntWatermark.Dispose() : fmtFormat.Dispose()
         End If
+        solidBrushBackground.Dispose()
         gfx.Dispose()
     End Sub
 
@@ -617,6 +625,7 @@ Public Class Form1
         Dim lngRows, lngCellHeight As Integer
         Dim fntCalendar As New Font(FontFamily.GenericSansSerif, intFontSize, FontStyle.Bold)
         lngCellHeight = fntCalendar.Height()
+        fntCalendar.Dispose()
         Dim oFirstDayOfWeek As System.DayOfWeek = System.Enum.Parse(GetType(System.DayOfWeek), Me.ddlFirstDayOfWeek.SelectedItem)
         'Determine the first day of the month
         Dim intRows, intWeekOffset, intFirstDayOffset As Integer, dtFirstDayInCalendar, dtLastDayInCalendar, dtCurrent As Date
@@ -732,6 +741,8 @@ Public Class Form1
             gfx.DrawString(intRow, fntCalendar, solidBrushBackground, lngX + 2, lngY + 2, fmtFormat)
             gfx.DrawString(intRow, fntCalendar, solidBrushForeground, lngX, lngY, fmtFormat)
         Next
+        solidBrushForeground.Dispose() : solidBrushBackground.Dispose() : solidBrushBackground1.Dispose()
+        penForeground.Dispose() : penBackground.Dispose() : fntCalendar.Dispose() : fmtFormat.Dispose()
 
         Return (lngY - intY) + lngCellHeight * 2
     End Function
@@ -948,7 +959,7 @@ Public Class Form1
         Dim tsNextChange As TimeSpan = dtNextDateTime.Subtract(Now())
 
         With NotifyIcon
-            .Text &= vbCrLf & "Next change in " & tsNextChange.Hours.ToString().PadLeft(2, CChar("0")) & ":" _
+            .Text &= vbCrLf & "Next change in " & Fix(tsNextChange.TotalHours).ToString().PadLeft(2, CChar("0")) & ":" _
                 & tsNextChange.Minutes.ToString().PadLeft(2, CChar("0")) & ":" _
                 & tsNextChange.Seconds.ToString().PadLeft(2, CChar("0"))
         End With
