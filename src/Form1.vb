@@ -2,9 +2,7 @@ Imports System.IO
 Imports System.Drawing.Imaging
 Imports System.Drawing
 Imports System.Drawing.Drawing2D
-Imports System.Runtime.InteropServices.Marshal
 Imports System.Runtime.InteropServices
-Imports System.Exception
 
 Public Class Form1
     Inherits System.Windows.Forms.Form
@@ -69,9 +67,9 @@ Public Class Form1
     Dim objProcessedImage As Bitmap
     Dim fs As FileStream
 
-    Dim objRandom As Object = New Random(CInt(Now.Ticks Mod 100000))
+    Dim objRandom As New Random(CInt(Now.Ticks Mod 100000))
 
-    Dim strExecutablePath As Object
+    Dim strExecutablePath As String
     Dim intWidth As Integer = System.Windows.Forms.Screen.PrimaryScreen.Bounds.Width
     Dim intHeight As Integer = System.Windows.Forms.Screen.PrimaryScreen.Bounds.Height
     Dim strImagePath As String
@@ -128,8 +126,6 @@ Public Class Form1
         txtHotkeyNext.Text = ConfigSetting("HotkeyNext")
 
         'Register the hotkey
-        Dim oHotkeyModifiersFunction As New HotkeyModifierFlags
-        oHotkeyModifiersFunction = 0%
         RegisterHotkey(ddlHotkeyRandom, txtHotkeyRandom, HOTKEY_RANDOM)
         RegisterHotkey(ddlHotkeyNext, txtHotkeyNext, HOTKEY_NEXT)
         SetDesktopTimer()
@@ -142,22 +138,21 @@ Public Class Form1
 
     Private Sub RegisterHotkey(ByVal ddlHotKey As ComboBox, ByVal txtHotkey As TextBox, ByVal intID As Integer)
         'Register the hotkey
-        Dim oHotkeyModifiersFunction As New HotkeyModifierFlags
-        oHotkeyModifiersFunction = 0%
+        Dim oHotkeyModifiers As HotkeyModifierFlags
 
         If ddlHotKey.SelectedItem.ToString.ToLower.IndexOf("ctl") > -1 Then
-            oHotkeyModifiersFunction = oHotkeyModifiersFunction + HotkeyModifierFlags.MOD_CONTROL
+            oHotkeyModifiers = oHotkeyModifiers + HotkeyModifierFlags.MOD_CONTROL
         End If
         If ddlHotKey.SelectedItem.ToString.ToLower.IndexOf("alt") > -1 Then
-            oHotkeyModifiersFunction = oHotkeyModifiersFunction + HotkeyModifierFlags.MOD_ALT
+            oHotkeyModifiers = oHotkeyModifiers + HotkeyModifierFlags.MOD_ALT
         End If
         If ddlHotKey.SelectedItem.ToString.ToLower.IndexOf("shift") > -1 Then
-            oHotkeyModifiersFunction = oHotkeyModifiersFunction + HotkeyModifierFlags.MOD_SHIFT
+            oHotkeyModifiers = oHotkeyModifiers + HotkeyModifierFlags.MOD_SHIFT
         End If
 
         'A text that names no key (yet) registers nothing
         Dim oKey As Keys
-        If System.Enum.TryParse(txtHotkey.Text, oKey) Then RegisterHotkey(Handle, intID, oHotkeyModifiersFunction, CInt(oKey))
+        If System.Enum.TryParse(txtHotkey.Text, oKey) Then RegisterHotkey(Handle, intID, oHotkeyModifiers, CInt(oKey))
     End Sub
 
     Private Sub UnregisterHotkey(ByVal intID As Integer)
@@ -522,7 +517,6 @@ Public Class Form1
     Friend Sub ProcessImage(ByVal strFileName As String, ByVal intMaxWidth As Integer, ByVal intMaxHeight As Integer, ByVal intJPEGQuality As Integer, ByVal boolShowImageName As Boolean, ByVal cBackgroundColour As Color)
         Try
             Me.objProcessedImage = New Bitmap(intMaxWidth, intMaxHeight)
-            Dim myEncoderParameters As New EncoderParameters(1)
 
             Dim intOriginalWidth As Integer = Me.objImage.Width
             Dim intOriginalHeight As Integer = Me.objImage.Height
@@ -549,8 +543,6 @@ Public Class Form1
                     intWidth = (intOriginalWidth * intHeight) / intOriginalHeight
                 End If
             End If
-
-            myEncoderParameters = New EncoderParameters(1)
 
             resampleImage(strFileName, intWidth, intHeight, (Not _licenseKeyStatus = LicenseKeyStatus.Valid AndAlso Not _licenseKeyStatus = LicenseKeyStatus.Temporary), boolShowImageName)
 
@@ -622,13 +614,13 @@ Public Class Form1
     Private Function GetCalendarHeight(ByVal intMonthOffset As Integer, ByVal intFontSize As Integer) As Integer
         'Get the number of rows
         Dim dtMonth As Date = Today.AddMonths(intMonthOffset)
-        Dim lngRows, lngCellHeight As Integer
+        Dim lngCellHeight As Integer
         Dim fntCalendar As New Font(FontFamily.GenericSansSerif, intFontSize, FontStyle.Bold)
         lngCellHeight = fntCalendar.Height()
         fntCalendar.Dispose()
         Dim oFirstDayOfWeek As System.DayOfWeek = System.Enum.Parse(GetType(System.DayOfWeek), Me.ddlFirstDayOfWeek.SelectedItem)
         'Determine the first day of the month
-        Dim intRows, intWeekOffset, intFirstDayOffset As Integer, dtFirstDayInCalendar, dtLastDayInCalendar, dtCurrent As Date
+        Dim intRows, intFirstDayOffset As Integer, dtCurrent As Date
         dtCurrent = New Date(dtMonth.Year, dtMonth.Month, 1)
         intFirstDayOffset = dtCurrent.DayOfWeek
         For intRow As Integer = 1 To Date.DaysInMonth(dtMonth.Year, dtMonth.Month)
@@ -638,11 +630,11 @@ Public Class Form1
     End Function
 
     Private Sub DrawCalendar(ByRef gfx As System.Drawing.Graphics, ByVal rect As Rectangle)
-        Dim lngX As Integer = 0, lngY As Integer = 0, lngHeight As Integer = 0, lngWidth As Integer = 0, lngCurrent As Integer
+        Dim lngX As Integer = 0, lngY As Integer = 0, lngCurrent As Integer
         Dim lngPreviousHeight As Integer = 0, lngNextHeight As Integer = 0
         Dim lngCurrentMonthHeight As Integer = GetCalendarHeight(0, ddlFontSizeCurrentMonth.SelectedItem)
-        Dim strHorizontalPositioning As String = CalendarPositionPicker.CurrentPosition.Split(CChar(" "))(1)
-        Dim strVerticalPositioning As String = CalendarPositionPicker.CurrentPosition.Split(CChar(" "))(0)
+        Dim strHorizontalPositioning As String = CalendarPositionPicker.CurrentPosition.Split(" "c)(1)
+        Dim strVerticalPositioning As String = CalendarPositionPicker.CurrentPosition.Split(" "c)(0)
         Dim lngPreviousWidth As Integer = IIf(ddlPreviousMonths.SelectedItem <> "0 months", GetCalendarWidth(ddlFontSizeOtherMonths.SelectedItem) * 7 + 10, 0)
         Dim lngNextWidth As Integer = IIf(ddlFutureMonths.SelectedItem <> "0 months", GetCalendarWidth(ddlFontSizeOtherMonths.SelectedItem) * 7, 0)
         Dim lngCurrentMonthWidth As Integer = (GetCalendarWidth(ddlFontSizeCurrentMonth.SelectedItem) * 7) - 5
@@ -661,9 +653,9 @@ Public Class Form1
         'Depending on the element chosen for the position, set the X
         Select Case strHorizontalPositioning
             Case "left"
-                lngX = 10
+                lngX = MARGIN_LEFT
             Case "right"
-                lngX = rect.Width - 5 - lngPreviousWidth - lngNextWidth - lngCurrentMonthWidth
+                lngX = rect.Width - MARGIN_RIGHT - lngPreviousWidth - lngNextWidth - lngCurrentMonthWidth
             Case "centre"
                 lngX = (rect.Width / 2) - ((lngPreviousWidth + lngNextWidth + lngCurrentMonthWidth) / 2)
         End Select
@@ -672,9 +664,9 @@ Public Class Form1
         'Depending on the element chosen for the position, set the Y
         Select Case strVerticalPositioning
             Case "top"
-                lngY = 10
+                lngY = MARGIN_TOP
             Case "bottom"
-                lngY = rect.Height - 10 - Math.Max(Math.Max(lngPreviousHeight, lngNextHeight), lngCurrentMonthHeight)
+                lngY = rect.Height - MARGIN_BOTTOM - Math.Max(Math.Max(lngPreviousHeight, lngNextHeight), lngCurrentMonthHeight)
             Case "middle"
                 lngY = (rect.Height / 2) - (Math.Max(Math.Max(lngPreviousHeight, lngNextHeight), lngCurrentMonthHeight) / 2)
         End Select
@@ -700,16 +692,16 @@ Public Class Form1
     Private Function DrawCalendar(ByVal gfx As System.Drawing.Graphics, ByVal intMonthOffset As Integer, ByVal intFontSize As Integer, ByVal intX As Integer, ByVal intY As Integer) As Integer
         Dim lngX As Integer, lngY As Integer
         Dim lngColWidth As Integer = GetCalendarWidth(intFontSize)
-        Dim lngRows As Integer, dTime As Date, fntCalendar As Font, fmtFormat As StringFormat, penCalendar As Pen
+        Dim dTime As Date, fntCalendar As Font, fmtFormat As StringFormat
         Dim solidBrushForeground As SolidBrush = New SolidBrush(Me.btnCalendarColour.BackColor), solidBrushBackground As New SolidBrush(Color.FromArgb(128, 0, 0, 0))
         Dim solidBrushBackground1 As New SolidBrush(Color.FromArgb(128, Me.btnTodayColour.BackColor.R, Me.btnTodayColour.BackColor.G, Me.btnTodayColour.BackColor.B))
-        Dim penForeground As Pen = New Pen(solidBrushForeground, 0.5), penBackground As New Pen(solidBrushBackground1, 2)
+        Dim penForeground As Pen = New Pen(solidBrushForeground, 0.5)
         fntCalendar = New Font(FontFamily.GenericSansSerif, intFontSize, FontStyle.Bold)
         fmtFormat = New StringFormat() : fmtFormat.Alignment = StringAlignment.Center
         Dim lngCellHeight As Integer = fntCalendar.Height()
         Dim oFirstDayOfWeek As System.DayOfWeek = System.Enum.Parse(GetType(System.DayOfWeek), Me.ddlFirstDayOfWeek.SelectedItem)
         Dim strDaysOfWeek() As String = {"S", "M", "T", "W", "T", "F", "S"}
-        Dim intRows, intWeekOffset, intFirstDayOffset As Integer, dtFirstDayInCalendar, dtLastDayInCalendar, dtCurrent As Date
+        Dim intRows, intFirstDayOffset As Integer, dtCurrent As Date
         dTime = Today.AddMonths(intMonthOffset)
         Dim strText As String = MonthName(dTime.Month()) & IIf(intMonthOffset = 0, " " & dTime.Day, "") & ", " & dTime.Year
         'Write the background for the month name
@@ -742,7 +734,7 @@ Public Class Form1
             gfx.DrawString(intRow, fntCalendar, solidBrushForeground, lngX, lngY, fmtFormat)
         Next
         solidBrushForeground.Dispose() : solidBrushBackground.Dispose() : solidBrushBackground1.Dispose()
-        penForeground.Dispose() : penBackground.Dispose() : fntCalendar.Dispose() : fmtFormat.Dispose()
+        penForeground.Dispose() : fntCalendar.Dispose() : fmtFormat.Dispose()
 
         Return (lngY - intY) + lngCellHeight * 2
     End Function
@@ -944,7 +936,7 @@ Public Class Form1
         If (String.Compare(newVersion, currentVersion) = 0) Then
             Return False
         Else
-            Dim arrNewVersion() As String = newVersion.Split(CChar(".")), arrCurrentVersion() As String = currentVersion.Split(CChar("."))
+            Dim arrNewVersion() As String = newVersion.Split("."c), arrCurrentVersion() As String = currentVersion.Split("."c)
             Dim intItem As Integer
             For intItem = 0 To arrNewVersion.Length - 1
                 If Int32.Parse(arrNewVersion(intItem)) > Int32.Parse(arrCurrentVersion(intItem)) Then Return True
@@ -959,11 +951,10 @@ Public Class Form1
         Dim tsNextChange As TimeSpan = dtNextDateTime.Subtract(Now())
 
         With NotifyIcon
-            .Text &= vbCrLf & "Next change in " & Fix(tsNextChange.TotalHours).ToString().PadLeft(2, CChar("0")) & ":" _
-                & tsNextChange.Minutes.ToString().PadLeft(2, CChar("0")) & ":" _
-                & tsNextChange.Seconds.ToString().PadLeft(2, CChar("0"))
+            .Text &= vbCrLf & "Next change in " & Fix(tsNextChange.TotalHours).ToString().PadLeft(2, "0"c) & ":" _
+                & tsNextChange.Minutes.ToString().PadLeft(2, "0"c) & ":" _
+                & tsNextChange.Seconds.ToString().PadLeft(2, "0"c)
         End With
-        tsNextChange = Nothing
     End Sub
 
     Private Sub btnCalendarColour_Click(ByVal sender As System.Object, ByVal e As System.EventArgs) Handles btnCalendarColour.Click
