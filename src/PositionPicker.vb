@@ -66,26 +66,26 @@ Public Class PositionPicker
 
         ' The value must be "<row> <column>", e.g. "bottom right". A value with no space makes the
         ' (1) index throw.
-        Dim pos1 As String = CurrentPosition.Split(" "c)(1)
-        Dim pos2 As String = CurrentPosition.Split(" "c)(0)
+        Dim column As String = CurrentPosition.Split(" "c)(1)
+        Dim row As String = CurrentPosition.Split(" "c)(0)
 
-        Dim pos1int, pos2int As Integer
+        Dim columnIndex, rowIndex As Integer
 
         ' A word that matches no case leaves its index at 0, which selects the left column or top
         ' row.
-        Select Case pos1
+        Select Case column
 
-            Case "left" : pos1int = 0
-            Case "centre" : pos1int = 1
-            Case "right" : pos1int = 2
+            Case "left" : columnIndex = 0
+            Case "centre" : columnIndex = 1
+            Case "right" : columnIndex = 2
 
         End Select
 
-        Select Case pos2
+        Select Case row
 
-            Case "top" : pos2int = 0
-            Case "middle" : pos2int = 1
-            Case "bottom" : pos2int = 2
+            Case "top" : rowIndex = 0
+            Case "middle" : rowIndex = 1
+            Case "bottom" : rowIndex = 2
 
         End Select
 
@@ -100,7 +100,7 @@ Public Class PositionPicker
 
         ' The outer index is the column and the inner is the row. For example, "top right" gives
         ' _buttons(2)(0), which is btnTopRight.
-        _buttons(pos1int)(pos2int).BackColor = ActiveColor
+        _buttons(columnIndex)(rowIndex).BackColor = ActiveColor
 
     End Sub
 

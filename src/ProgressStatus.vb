@@ -5,22 +5,21 @@ Public Class ProgressStatus
     ''' <summary>
     ''' -1 means no panel is owner-drawn, so the progress bar is never shown.
     ''' </summary>
-    Private _progressBar As Integer = -1
+    Private _progressBarPanel As Integer = -1
 
     Public Sub New()
         progressBar.Hide()
         Me.Controls.Add(progressBar)
 
-        ' Declared as Object, so member access is late-bound and needs Option Strict Off.
-        Dim p1 As Object = New StatusBarPanel
-        Dim p2 As Object = New StatusBarPanel
-        Dim p3 As Object = New StatusBarPanel
-        Dim p4 As Object = New StatusBarPanel
+        Dim p1 As New StatusBarPanel
+        Dim p2 As New StatusBarPanel
+        Dim p3 As New StatusBarPanel
+        Dim p4 As New StatusBarPanel
 
         p1.Text = ""
         p1.Width = 250
 
-        p2.width = 70
+        p2.Width = 70
         p3.Text = ""
         p3.Width = 200
 
@@ -42,14 +41,14 @@ Public Class ProgressStatus
 
     Public Property setProgressBar() As Integer
         Get
-            Return _progressBar
+            Return _progressBarPanel
         End Get
         Set(ByVal Value As Integer)
-            _progressBar = Value
+            _progressBarPanel = Value
             If Not Value = -1 Then
                 ' The index must be a valid panel index or this throws. A previously chosen panel
                 ' keeps its owner-draw style.
-                Panels(_progressBar).Style = StatusBarPanelStyle.OwnerDraw
+                Panels(_progressBarPanel).Style = StatusBarPanelStyle.OwnerDraw
             End If
         End Set
     End Property
