@@ -1,4 +1,4 @@
-''' <summary>One test a job of ../shared/JOBS.md, through Form1 as the program joins it.</summary>
+''' <summary>One test for each thing a user does with LantaZa, through Form1 as the program joins it.</summary>
 Public Class JobTests
     Private ReadOnly _screen As Rectangle = Screen.PrimaryScreen.Bounds
     Private Const WM_HOTKEY As Integer = &H312
